@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class EKZMain
-    Inherits TORTERIO.PlugInLib.AbstractPlugInUC
+    Inherits ISH.PlugInLib.AbstractPlugInUC
 
     'UserControl überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -30,7 +30,7 @@ Partial Class EKZMain
         Me.lblDokument = New System.Windows.Forms.LinkLabel()
         Me.tabAusw = New System.Windows.Forms.TabControl()
         Me.TabPage2 = New System.Windows.Forms.TabPage()
-        Me.dgWindows = New TORTERIO.TORTERIO_DataGridView()
+        Me.dgWindows = New ISH.ISH_DataGridView()
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.numTol = New System.Windows.Forms.NumericUpDown()
         Me.Label7 = New System.Windows.Forms.Label()
@@ -168,8 +168,8 @@ Partial Class EKZMain
         DataGridViewCellStyle1.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.White
         DataGridViewCellStyle1.Font = New System.Drawing.Font("Arial", 9.0!)
-        DataGridViewCellStyle1.ForeColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.TextColor
-        DataGridViewCellStyle1.SelectionBackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.AccentColor
+        DataGridViewCellStyle1.ForeColor = ISH.ISH_Theming.Theming.CurrentTheme.TextColor
+        DataGridViewCellStyle1.SelectionBackColor = ISH.ISH_Theming.Theming.CurrentTheme.AccentColor
         DataGridViewCellStyle1.SelectionForeColor = System.Drawing.Color.White
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
         Me.dgWindows.DefaultCellStyle = DataGridViewCellStyle1
@@ -278,7 +278,7 @@ Partial Class EKZMain
         '
         Me.txtLiegInfo.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.txtLiegInfo.BackColor = TORTERIO.TORTERIO_Theming.Theming.CurrentTheme.InfoColor
+        Me.txtLiegInfo.BackColor = ISH.ISH_Theming.Theming.CurrentTheme.InfoColor
         Me.txtLiegInfo.Location = New System.Drawing.Point(6, 150)
         Me.txtLiegInfo.Multiline = True
         Me.txtLiegInfo.Name = "txtLiegInfo"
@@ -568,7 +568,7 @@ Partial Class EKZMain
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents tabAusw As System.Windows.Forms.TabControl
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
-    Friend WithEvents dgWindows As TORTERIO.TORTERIO_DataGridView
+    Friend WithEvents dgWindows As ISH.ISH_DataGridView
     Friend WithEvents numTol As System.Windows.Forms.NumericUpDown
     Friend WithEvents lblDokument As System.Windows.Forms.LinkLabel
 End Class

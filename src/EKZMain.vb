@@ -1,12 +1,12 @@
-Imports TORTERIO.PlugInLib.PlugInLib
-Imports TORTERIO.XMLStructure
-Imports TORTERIO.XMLStructure.XMLDocument
-Imports TORTERIO.XMLStructure.XMLDocument.XMLEntities
-Imports TORTERIO.XMLStructure.XMLProject
-Imports TORTERIO
-Imports TORTERIO.PlugInLib
+Imports ISH.PlugInLib.PlugInLib
+Imports ISH.XMLStructure
+Imports ISH.XMLStructure.XMLDocument
+Imports ISH.XMLStructure.XMLDocument.XMLEntities
+Imports ISH.XMLStructure.XMLProject
+Imports ISH
+Imports ISH.PlugInLib
 Imports System.Text
-Imports TORTERIO.BLL
+Imports ISH.BLL
 Imports GarlaRen.Geometry
 Imports System.IO
 
@@ -14,8 +14,8 @@ Imports System.IO
 Public Class EKZMain
     Inherits AbstractPlugInUC
 
-    Private m_datasource As TORTERIODataSource
-    Private m_SecPolicy As DRARALIOSecurityPolicy
+    Private m_datasource As ISHDataSource
+    Private m_SecPolicy As LROOESecurityPolicy
     Private m_Header As ucHeader
     Private m_Provider As IElementsDataProvider
     Private m_Drawings As New List(Of XMLDoc)     ' Liste der zu bearbeitenden Pläne.
@@ -34,7 +34,7 @@ Public Class EKZMain
 
     Public Sub New()
         InitializeComponent()
-        Me.m_SecPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy(ProvidedName)
+        Me.m_SecPolicy = LROOESecurityProvider.GetInheritedSecPolicy(ProvidedName)
         ' m_PManager is Shared, so every instance sets it and the last one set is what PManager
         ' returns.
         m_PManager = PlugInManager
@@ -119,7 +119,7 @@ Public Class EKZMain
     End Sub
 #End Region
 #Region "Overrides"
-    Public Overrides Sub GraphDocChanged(ByVal GraphDoc As TORTERIO.TORTERIO2DEngine.TORTERIODocuments.ISHGDocument)
+    Public Overrides Sub GraphDocChanged(ByVal GraphDoc As ISH.ISH2DEngine.ISHDocuments.ISHGDocument)
     End Sub
 
     ''' <summary>
@@ -137,7 +137,7 @@ Public Class EKZMain
     ''' <param name="GraphDoc">Das aktuell geoffnete Grafikdokument</param>
     ''' <returns>Gibt zurück ob das PlugIn Initialisiert werden konnte</returns>
     ''' <remarks></remarks>
-    Public Overrides Function InitializePlugIn(ByVal GraphDoc As TORTERIO.TORTERIO2DEngine.TORTERIODocuments.ISHGDocument, ByVal CurrXMLDoc As TORTERIO.XMLStructure.XMLDocument.XMLDoc) As Boolean
+    Public Overrides Function InitializePlugIn(ByVal GraphDoc As ISH.ISH2DEngine.ISHDocuments.ISHGDocument, ByVal CurrXMLDoc As ISH.XMLStructure.XMLDocument.XMLDoc) As Boolean
 
 
     End Function
@@ -159,7 +159,7 @@ Public Class EKZMain
     ''' </summary>
     ''' <param name="CurrXMLDoc">Das aktive XML Dokument</param>
     ''' <remarks></remarks>
-    Public Overrides Sub XMLDocChanged(ByVal CurrXMLDoc As TORTERIO.XMLStructure.XMLDocument.XMLDoc)
+    Public Overrides Sub XMLDocChanged(ByVal CurrXMLDoc As ISH.XMLStructure.XMLDocument.XMLDoc)
         ' The document count is refreshed first, then the counts, and then the window data is
         ' published for the new plan.
         LoadDokumentenverwaltung()
@@ -169,7 +169,7 @@ Public Class EKZMain
     End Sub
 
 
-    Public Overrides Sub SelectedGraphElementsChanged(ByVal Elements As TORTERIO.TORTERIOCollections.TORTERIOHashArrayList)
+    Public Overrides Sub SelectedGraphElementsChanged(ByVal Elements As ISH.ISHCollections.ISHHashArrayList)
         SelectElementChanged(Elements)
     End Sub
 
@@ -206,7 +206,7 @@ Public Class EKZMain
                 Dim WindowCount As Integer = 0
 
                 If (XMLDoc.CurrentXMLDoc IsNot Nothing) AndAlso (XMLDoc.CurrentXMLDoc.GraphDoc IsNot Nothing) Then
-                    For Each gb As TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGBase In XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects
+                    For Each gb As ISH.ISH2DEngine.ISHGraphObjects.ISHGBase In XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects
                         ' Only windows are counted here, not doors.
                         If gb.GewerkID = Me.FeGewerkId Then WindowCount += 1
                     Next
@@ -247,7 +247,7 @@ Public Class EKZMain
     ''' </summary>
     ''' <param name="Elements"></param>
     ''' <remarks></remarks>
-    Private Sub SelectElementChanged(Elements As TORTERIO.TORTERIOCollections.TORTERIOHashArrayList)
+    Private Sub SelectElementChanged(Elements As ISH.ISHCollections.ISHHashArrayList)
         ' hier sammeln wir die Elemente die uns interessieren
         Dim SqlInList As String = IdsFromSelection(Elements)
 
@@ -285,7 +285,7 @@ Public Class EKZMain
     ''' <param name="Elements"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function IdsFromSelection(ByVal Elements As TORTERIO.TORTERIOCollections.TORTERIOHashArrayList) As String
+    Private Function IdsFromSelection(ByVal Elements As ISH.ISHCollections.ISHHashArrayList) As String
         ' hier sammeln wir die Elemente die uns interessieren
         Dim ids As List(Of String) = QuotedIdsFromSelection(Elements)
 
@@ -296,10 +296,10 @@ Public Class EKZMain
         End If
     End Function
 
-    Private Function QuotedIdsFromSelection(ByVal Elements As TORTERIO.TORTERIOCollections.TORTERIOHashArrayList) As List(Of String)
+    Private Function QuotedIdsFromSelection(ByVal Elements As ISH.ISHCollections.ISHHashArrayList) As List(Of String)
         ' Only windows can be assigned, and doors are ignored. Each id is quoted with inner
         ' apostrophes doubled, so O'1 becomes 'O''1'.
-        Dim wnds = From gb As TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGBase In Elements Where gb.GewerkID = FeGewerkId
+        Dim wnds = From gb As ISH.ISH2DEngine.ISHGraphObjects.ISHGBase In Elements Where gb.GewerkID = FeGewerkId
         Dim ids As New List(Of String)
         For Each wnd In wnds
             ids.Add("'" & Replace(wnd.RKVId, "'", "''") & "'")
@@ -391,7 +391,7 @@ Public Class EKZMain
             Dim geo As New Geometry
 
             ' numTol is in centimetres (0 to 20, step 0.25, default 4). Dividing by 100 gives, for
-            ' example, 4 → 0.04 for TORTERIOEkLine.
+            ' example, 4 → 0.04 for ISHEkLine.
             Dim toll As Double = Convert.ToDouble(numTol.Value) / 100.0R
             ' Values above the default 4 only produce a warning, and the calculation still runs.
             If numTol.Value > 4 Then
@@ -408,8 +408,8 @@ Public Class EKZMain
             End If
             ' holen der aktuellen Dokumente und Verarbeitung der beteiligten gb zu einem edk
             For Each doc In m_Drawings
-                Dim aussengrenzen As New List(Of TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGPolyLine)
-                Dim waende As New List(Of TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGPolyLine)
+                Dim aussengrenzen As New List(Of ISH.ISH2DEngine.ISHGraphObjects.ISHGPolyLine)
+                Dim waende As New List(Of ISH.ISH2DEngine.ISHGraphObjects.ISHGPolyLine)
                 ' A single Nothing entry aborts the whole run before any results are shown.
                 If doc Is Nothing Then
                     MsgBox("Ein Dokument hat keinen Wert - Berechnung wird abgebrochen!", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
@@ -424,7 +424,7 @@ Public Class EKZMain
                     End If
                 End If
                 ' sammeln der Aussengrenzen und wandlinien
-                For Each gbase As TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGBase In doc.GraphDoc.GraphObjects
+                For Each gbase As ISH.ISH2DEngine.ISHGraphObjects.ISHGBase In doc.GraphDoc.GraphObjects
                     If gbase.AcadLayer <> String.Empty Then
                         If gbase.AcadLayer Like Declarations.Aussengrenze + "*" Then
                             aussengrenzen.Add(gbase)
@@ -435,10 +435,10 @@ Public Class EKZMain
                     End If
                 Next
                 ' Segmentzuordung extrahieren damit wir die zugehörigkeit der fenster nachvollziehen können
-                Dim ekzLineColl As New Dictionary(Of String, List(Of TORTERIOEkLine))
-                For Each aussen As TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGPolyLine In aussengrenzen
+                Dim ekzLineColl As New Dictionary(Of String, List(Of ISHEkLine))
+                For Each aussen As ISH.ISH2DEngine.ISHGraphObjects.ISHGPolyLine In aussengrenzen
                     ' anlegen der Zuordungstabelle
-                    Dim ul As New List(Of TORTERIOEkLine)
+                    Dim ul As New List(Of ISHEkLine)
                     ' Outlines are keyed by Name. Two outlines with the same name in one plan make
                     ' Add throw, which ends the whole calculation.
                     ekzLineColl.Add(aussen.Name, ul)
@@ -451,7 +451,7 @@ Public Class EKZMain
                         border = ""
                     End If
                     ' rekursion auf Wandlines/Wandpolygon
-                    For Each wnd As TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGBase In doc.GraphDoc.GraphObjects
+                    For Each wnd As ISH.ISH2DEngine.ISHGraphObjects.ISHGBase In doc.GraphDoc.GraphObjects
                         ' The id must have at least 14 characters because the floor id is cut from
                         ' it below. Windows and doors with shorter ids are left out of the
                         ' calculation.
@@ -459,9 +459,9 @@ Public Class EKZMain
                             ' The element is converted to a polyline here. Any other element type
                             ' throws, and the outer handler ends the whole calculation with a
                             ' message.
-                            Dim wndGB As TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGPolyLine = wnd
+                            Dim wndGB As ISH.ISH2DEngine.ISHGraphObjects.ISHGPolyLine = wnd
                             ' schauen, das sollte poly sein. das heißt eine line minimum
-                            Dim currPoints() As TORTERIO.TORTERIOGeometrics.TORTERIOPoint = wndGB.Points
+                            Dim currPoints() As ISH.ISHGeometrics.ISHPoint = wndGB.Points
                             ' Only the X of the first and last point is compared. If they differ,
                             ' a copy with the first point appended closes the outline, so A,B,C
                             ' becomes A,B,C,A and yields the segments AB, BC and CA.
@@ -477,18 +477,18 @@ Public Class EKZMain
                             ' skipped, so an element gets at most one line per outline.
                             For indx As Integer = 0 To currPoints.Length - 2
                                 ' für poly wird für jede Einzelline die nähere Stelle gesucht und in der collektion / objecthash gesichert
-                                Dim p1 As TORTERIO.TORTERIOGeometrics.TORTERIOPoint = currPoints(indx)
-                                Dim p2 As TORTERIO.TORTERIOGeometrics.TORTERIOPoint = currPoints(indx + 1)
+                                Dim p1 As ISH.ISHGeometrics.ISHPoint = currPoints(indx)
+                                Dim p2 As ISH.ISHGeometrics.ISHPoint = currPoints(indx + 1)
 
                                 ' liegt innerhalb der Toleranz - gefunden-> zuordnen
                                 If wndGB.LayerName Is Nothing Then wndGB.LayerName = ""
-                                Dim line As New TORTERIOEkLine(p1, p2, wndGB.LayerName, aussen.Points, wnd, toll)
+                                Dim line As New ISHEkLine(p1, p2, wndGB.LayerName, aussen.Points, wnd, toll)
                                 ' Segments whose overlap length is 0.3 or less do not count as
                                 ' lying on this outline.
                                 If line.WndLength > 0.3 Then
                                     ' The floor id is the last three of the first 14 characters.
                                     ' For the id "ABCDEFGHIJKLMNOP" that is "LMN".
-                                    line.GeschossIDShort = Strings.Right(CType(wndGB, TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGBase).RKVId.Substring(0, 14), 3)
+                                    line.GeschossIDShort = Strings.Right(CType(wndGB, ISH.ISH2DEngine.ISHGraphObjects.ISHGBase).RKVId.Substring(0, 14), 3)
                                     line.BorderCategory = border
                                     ul.Add(line)
                                     ' gefunden -> nächstes Fenster
@@ -505,21 +505,21 @@ Public Class EKZMain
                         End If
                     Next
                 Next
-                For Each ul As List(Of TORTERIOEkLine) In ekzLineColl.Values
+                For Each ul As List(Of ISHEkLine) In ekzLineColl.Values
                     ' element zu datensatz konvertieren
-                    For Each line As TORTERIOEkLine In ul
+                    For Each line As ISHEkLine In ul
                         ' vom Element wieder holen
-                        If line.SourceElement IsNot Nothing AndAlso line.SourceElement.AttachedObjects IsNot Nothing AndAlso CType(line.SourceElement.AttachedObjects, TORTERIOGraphNode).ThemeFieldValColl IsNot Nothing Then
+                        If line.SourceElement IsNot Nothing AndAlso line.SourceElement.AttachedObjects IsNot Nothing AndAlso CType(line.SourceElement.AttachedObjects, ISHGraphNode).ThemeFieldValColl IsNot Nothing Then
                             ' The width starts as "0". Windows read WEITE and doors read BREITE,
                             ' so both land in the Length column.
                             Dim WE As String = 0
                             If line.SourceElement.GewerkID = Me.FeGewerkId Then
-                                WE = CType(line.SourceElement.AttachedObjects, TORTERIOGraphNode).ThemeFieldValColl.Item("WEITE")
+                                WE = CType(line.SourceElement.AttachedObjects, ISHGraphNode).ThemeFieldValColl.Item("WEITE")
                             ElseIf line.SourceElement.GewerkID = Me.TuerGewerkId Then
-                                WE = CType(line.SourceElement.AttachedObjects, TORTERIOGraphNode).ThemeFieldValColl.Item("BREITE")
+                                WE = CType(line.SourceElement.AttachedObjects, ISHGraphNode).ThemeFieldValColl.Item("BREITE")
                             End If
-                            Dim HO As String = CType(line.SourceElement.AttachedObjects, TORTERIOGraphNode).ThemeFieldValColl.Item("HOEHE")
-                            Dim RaumID As String = CType(line.SourceElement.AttachedObjects, TORTERIOGraphNode).ThemeFieldValColl.Item("ZU_RAUM_INNEN")
+                            Dim HO As String = CType(line.SourceElement.AttachedObjects, ISHGraphNode).ThemeFieldValColl.Item("HOEHE")
+                            Dim RaumID As String = CType(line.SourceElement.AttachedObjects, ISHGraphNode).ThemeFieldValColl.Item("ZU_RAUM_INNEN")
                             Dim Typ As String = "UB"
                             If line.SourceElement.GewerkID = Me.FeGewerkId Then
                                 Typ = "Fenster"
@@ -667,7 +667,7 @@ Public Class EKZMain
     Private Function PublishData(ByVal ds As Geometry) As Boolean
         ' übertragen der IFrame informationen auf die entsprechenden Elemente im Plan
         Try
-            For Each gb As TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects.ISHGBase In XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects
+            For Each gb As ISH.ISH2DEngine.ISHGraphObjects.ISHGBase In XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects
                 If gb.GewerkID = Me.FeGewerkId OrElse gb.GewerkID = Me.TuerGewerkId Then
                     ' Only the first matching row is used, so for an element listed under several
                     ' outlines the first outline wins.
@@ -702,7 +702,7 @@ Public Class EKZMain
                     prop = New PropertyValue("EKZNutz", Nutz, "Nutzung", "Energiekennzahlen", "", GetType(String).FullName)
                     props.Add(prop.Name, prop)
 
-                    m_PManager.PublishInformation("GarlaRen.DRARALIODataCollector", ProvidedName, gb.RKVId, props)
+                    m_PManager.PublishInformation("GarlaRen.LROOEDataCollector", ProvidedName, gb.RKVId, props)
 
                 End If
             Next
@@ -801,19 +801,19 @@ Public Class EKZMain
             ' anlegen doc (nicht notwendig)
             BLL.FMDocuments.CreateWord(m_datasource, m_docCatID, m_DocWID, "Energiekennzahlen")
             ' Rechte prüfen
-            Dim policy As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedName, m_RKVID)
+            Dim policy As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend(ProvidedName, m_RKVID)
             ' Writing is allowed if either the project-dependent or the general EKZ policy permits
             ' it.
-            Dim policyEKZ As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy(ProvidedName)
+            Dim policyEKZ As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicy(ProvidedName)
             ' Modul starten (evtl. Rechteüberprufung????
-            Dim D As New BLL.DRARALIO.FDoc(m_datasource, m_PManager, m_docCatID, m_DocWID, m_RKVID, policy.AllowWrite Or policyEKZ.AllowWrite)
+            Dim D As New BLL.LROOE.FDoc(m_datasource, m_PManager, m_docCatID, m_DocWID, m_RKVID, policy.AllowWrite Or policyEKZ.AllowWrite)
 
 
             ' The second argument is used when no setting is stored.
-            D.DocServerPath = TORTERIO.PropertyService.Get(Of String)("RKVView.Documents.DocServerPath", "L:\RKVView_Dokumente")
-            D.DocServerVerifyPath = TORTERIO.PropertyService.Get(Of String)("RKVView.Documents.DocServerVerifyPath", "L:\RKVView_Dokumente\Verify")
-            D.DocServerTimeOut = TORTERIO.PropertyService.Get(Of Integer)("RKVView.Documents.Timeout", 120)
-            D.DocServerUse = TORTERIO.PropertyService.Get(Of Boolean)("RKVView.Documents.UseDocServer", True)
+            D.DocServerPath = ISH.PropertyService.Get(Of String)("RKVView.Documents.DocServerPath", "L:\RKVView_Dokumente")
+            D.DocServerVerifyPath = ISH.PropertyService.Get(Of String)("RKVView.Documents.DocServerVerifyPath", "L:\RKVView_Dokumente\Verify")
+            D.DocServerTimeOut = ISH.PropertyService.Get(Of Integer)("RKVView.Documents.Timeout", 120)
+            D.DocServerUse = ISH.PropertyService.Get(Of Boolean)("RKVView.Documents.UseDocServer", True)
             D.ShowDialog()
             D.Dispose()
             ' The document count on the link is refreshed after the dialog closes.

@@ -388,7 +388,7 @@ Public Class EKZMain_old
                 ' The floor ID is the last three characters of the file name, so "PLAN_101.dwf"
                 ' gives "101". It must match Right(rkv_id, 3) from the floor query, because facade
                 ' heights are looked up by it.
-                Dim IDGeschoss As String = Right(Path.GetFileNameWithoutExtension(f), 3)
+                Dim IDGeschoss As String = Strings.Right(Path.GetFileNameWithoutExtension(f), 3)
                 Dim Lines As List(Of ISHEkLine) = GetLinesByThemeRot(planDoc.GraphDoc.GraphObjects, sRKVIDs, IDGeschoss)
 
                 If (Not Lines Is Nothing) AndAlso (Lines.Count > 0) Then
@@ -473,7 +473,7 @@ Public Class EKZMain_old
                 'Write RxCy, "Geschoss", Geschossfläche, Geschosshöhe
                 Dim r As DataRow = dtGeschossBlock.Rows(RowDt)
 
-                Dim IDGeschoss As String = Right(r("rkv_id"), 3)
+                Dim IDGeschoss As String = Strings.Right(r("rkv_id"), 3)
 
                 ' Dots become commas, so IsNumeric and the implicit Double conversion below expect
                 ' a culture with a decimal comma. Height "2.80 m" becomes "2,80 ".
@@ -496,8 +496,8 @@ Public Class EKZMain_old
 
                     ' A repeated floor ID keeps its first height, and later rows for it are still
                     ' written.
-                    If Not dicGeschossHoehe.ContainsKey(Right(IDGeschoss, 3)) Then
-                        dicGeschossHoehe.Add(Right(IDGeschoss, 3), GeschosshoeheD)
+                    If Not dicGeschossHoehe.ContainsKey(Strings.Right(IDGeschoss, 3)) Then
+                        dicGeschossHoehe.Add(Strings.Right(IDGeschoss, 3), GeschosshoeheD)
                     Else
                         LogWarn("Geschossblock kommt mehrfach vor - eventuell werden falsche Daten zur Berechnung der Höhe herangezogen!.", "GebauedeGrenzen", Nothing)
                     End If
