@@ -17,14 +17,11 @@ Public Class Geometry
 
         Public Sub New()
             MyBase.New("Windows")
-            ' Spaltenreihenfolge wie in cmdRunCalc_Click und im Kopf von WriteData.
-            Columns.Add("RkvId", GetType(String))
-            Columns.Add("Angle", GetType(Double))
-            For Each name In {"Angle_Text", "Length", "Height", "Vintage", "Design", "Category", "RkvIdRoom", "TSNR", "RBNR", "RoomType"}
-                Columns.Add(name, GetType(String))
+            ' Spaltenreihenfolge wie in cmdRunCalc_Click und im Kopf von WriteData. Der Winkel ist Text,
+            ' damit WriteData ihn deutsch formatiert ablegen kann.
+            For Each name In {"RkvId", "Angle", "Angle_Text", "Length", "Height", "Vintage", "Design", "Category", "RkvIdRoom", "TSNR", "RBNR", "RoomType", "GewerkID", "GewerkLB"}
+                Columns.Add(name, If(name = "GewerkID", GetType(Integer), GetType(String)))
             Next
-            Columns.Add("GewerkID", GetType(Integer))
-            Columns.Add("GewerkLB", GetType(String))
         End Sub
 
         Protected Overrides Function GetRowType() As Type
