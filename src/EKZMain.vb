@@ -613,7 +613,7 @@ Public Class EKZMain
                         win.RoomType = m_QRRData(win.RkvIdRoom).Item("NUTZUNG")
                     End If
                     If m_EKZFenster.ContainsKey(win.RkvId) Then
-                        win.Vintage = m_EKZFenster(win.RkvId).Item("BAUJAHR")
+                        win.Vintage = m_EKZFenster(win.RkvId).Item("BAUJAHR").ToString()
                         win.Design = m_EKZFenster(win.RkvId).Item("AUFBAU")
                     End If
                 Next
