@@ -375,7 +375,7 @@ Public Class EKZMain_old
 
             ' Throws when the folder does not exist, and the Catch below shows that in a message
             ' box.
-            Dim DWFNames() As String = IO.Directory.GetFiles(sBestandspl_path, "*.dwf")
+            Dim DWFNames() As String = IO.Directory.GetFiles(sBestandspl_path.Replace("\", IO.Path.DirectorySeparatorChar), "*.dwf")
 
             Dim AllLines As List(Of ISHEkLine) = New List(Of ISHEkLine)
             For Each f As String In DWFNames
@@ -702,7 +702,7 @@ Public Class EKZMain_old
             Dim FirstRKVId As String = RKVIds.Split(","c)(0).Replace("'", "")
 
             Dim sql As String = "select * from t_liegenschaft " &
-                                "where liegid =" & FirstRKVId
+                                "where liegid =" & Strings.Left(FirstRKVId, 6)
 
             Dim row As DataRow = m_datasource.GetFirstRow(sql)
 
