@@ -126,6 +126,6 @@ Public Class HostWindow
 
     Private Sub ShowPublished()
         Dim gb As ISHGBase = TryCast(lstElements.SelectedItem, ISHGBase)
-        txtPublished.Text = If(gb Is Nothing, "", String.Join(vbCrLf, From p In Manager.PublishedFor(gb.RKVId) Select p.Name & " = " & p.Value))
+        txtPublished.Text = If(gb Is Nothing, "", String.Join(vbCrLf, From p In Manager.PublishedFor(gb.RKVId) Select p.Key & ": " & p.Value.Name & " = " & p.Value.Value))
     End Sub
 End Class

@@ -35,16 +35,23 @@ Namespace Excel
             Dim tabs As TabControl = CType(Window.Controls(0), TabControl)
             tabs.TabPages.Clear()
             For Each sheet In Sheets.Values
-                Dim list As New ListView With {.Name = sheet.Name, .View = View.Details, .Dock = DockStyle.Fill}
-                list.Columns.Add("Zelle", 80)
-                list.Columns.Add("Wert", 300)
-                For Each cell In sheet.Cells
-                    list.Items.Add(New ListViewItem({Address(cell.Key.Item1, cell.Key.Item2), Convert.ToString(cell.Value)}))
-                Next
                 Dim page As New TabPage(sheet.Name)
-                page.Controls.Add(list)
+                page.Controls.Add(New ListView With {.Name = sheet.Name, .View = View.Details, .Dock = DockStyle.Fill})
                 tabs.TabPages.Add(page)
+                CType(page.Controls(0), ListView).Columns.Add("Zelle", 80)
+                CType(page.Controls(0), ListView).Columns.Add("Wert", 300)
+                For Each cell In sheet.Cells
+                    ShowCell(sheet, cell.Key.Item1, cell.Key.Item2)
+                Next
             Next
+        End Sub
+
+        Friend Sub ShowCell(sheet As Worksheet, row As Integer, column As Integer)
+            If Window Is Nothing Then Return
+            Dim list As ListView = CType(Window.Controls.Find(sheet.Name, True)(0), ListView)
+            Dim name As String = Address(row, column)
+            If Not list.Items.ContainsKey(name) Then list.Items.Add(New ListViewItem({name, ""}) With {.Name = name})
+            list.Items(name).SubItems(1).Text = Convert.ToString(sheet.Cells(Tuple.Create(row, column)))
         End Sub
 
         Private Shared Function Address(row As Integer, column As Integer) As String
@@ -126,7 +133,7 @@ Namespace Excel
             End Get
             Set(value As Object)
                 m_Sheet.Cells(Tuple.Create(m_Row + row - 1, m_Column + column - 1)) = value
-                m_Sheet.App.ShowSheets()
+                m_Sheet.App.ShowCell(m_Sheet, m_Row + row - 1, m_Column + column - 1)
             End Set
         End Property
     End Class

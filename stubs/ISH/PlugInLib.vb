@@ -90,10 +90,11 @@ Namespace ISH.PlugInLib
         End Sub
 
         ''' <summary>
-        ''' Everything published for one element.
+        ''' Everything published for one element, with the target it was published to.
         ''' </summary>
-        Public Function PublishedFor(key As String) As List(Of PropertyValue)
-            Return (From entry In m_Published Where entry.Key.Item3 = key From p In entry.Value.Values Select p).ToList()
+        Public Function PublishedFor(key As String) As List(Of KeyValuePair(Of String, PropertyValue))
+            Return (From entry In m_Published Where entry.Key.Item3 = key
+                    From p In entry.Value.Values Select New KeyValuePair(Of String, PropertyValue)(entry.Key.Item1, p)).ToList()
         End Function
 
         ''' <summary>
