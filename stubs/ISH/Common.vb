@@ -10,14 +10,10 @@ Namespace ISH
     Public Class PropertyValue
         Public ReadOnly Name As String
         Public ReadOnly Value As String
-        Public ReadOnly DisplayName As String
-        Public ReadOnly Category As String
 
         Public Sub New(name As String, value As String, displayName As String, category As String, description As String, typeName As String)
             Me.Name = name
             Me.Value = value
-            Me.DisplayName = displayName
-            Me.Category = category
         End Sub
     End Class
 

@@ -35,11 +35,11 @@ Namespace Excel
             Dim tabs As TabControl = CType(Window.Controls(0), TabControl)
             tabs.TabPages.Clear()
             For Each sheet In Sheets.Values
-                Dim page As New TabPage(sheet.Name)
-                page.Controls.Add(New ListView With {.Name = sheet.Name, .View = View.Details, .Dock = DockStyle.Fill})
-                tabs.TabPages.Add(page)
-                CType(page.Controls(0), ListView).Columns.Add("Zelle", 80)
-                CType(page.Controls(0), ListView).Columns.Add("Wert", 300)
+                Dim list As New ListView With {.Name = sheet.Name, .View = View.Details, .Dock = DockStyle.Fill}
+                list.Columns.Add("Zelle", 80)
+                list.Columns.Add("Wert", 300)
+                tabs.TabPages.Add(New TabPage(sheet.Name))
+                tabs.TabPages(tabs.TabPages.Count - 1).Controls.Add(list)
                 For Each cell In sheet.Cells
                     ShowCell(sheet, cell.Key.Item1, cell.Key.Item2)
                 Next

@@ -20,10 +20,8 @@ Namespace ISH.PlugInLib.PlugInLib
     <AttributeUsage(AttributeTargets.Class)>
     Public Class SecurityInfoAttribute
         Inherits Attribute
-        Public ReadOnly Rights As String()
 
         Public Sub New(rights As String())
-            Me.Rights = rights
         End Sub
     End Class
 End Namespace
