@@ -672,7 +672,7 @@ Public Class EKZMain_old
                         Cell(RowIdxExcel, 2) = row.Linien.Count()
                         Cell(RowIdxExcel, 3) = Idx
                         Cell(RowIdxExcel, 4) = 1
-                        Cell(RowIdxExcel, 5) = FentsterAusrichtungVonEKLineText(row.Ausrichtung)
+                        Cell(RowIdxExcel, 5) = FentsterAusrichtungVonEKLineText("F" & row.Ausrichtung)
                         Cell(RowIdxExcel, 6) = 1
                         Cell(RowIdxExcel, 7) = 1
                         Cell(RowIdxExcel, 9) = Breite
