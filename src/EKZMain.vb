@@ -101,6 +101,7 @@ Public Class EKZMain
 
     End Sub
     Private Sub ContainerFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+        RemoveHandler XMLProject.ActiveProjectChanged, AddressOf ActiveProjectChanged
     End Sub
     Private Sub ActiveProjectChanged(ByVal sender As Object, ByVal e As ActiveProjectChangedEventArgs)
         CheckDataSource()
@@ -331,7 +332,7 @@ Public Class EKZMain
             PlugInManager.PublishInformation("Eigenschaftenfärbung", ProvidedName, Nothing, Nothing)
             CalcWindowStats()
         Catch ex As Exception
-
+            MsgBox("Fehler beim Löschen der Zuweisung!" & vbCrLf & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -339,10 +340,11 @@ Public Class EKZMain
         Try
             Dim ids As List(Of String) = QuotedIdsFromSelection(XMLDoc.CurrentXMLDoc.GraphDoc.SelectedObjects)
             Dim SqlInList As String = String.Join(",", ids)
+            ' The Baujahr is converted before the delete, so a non-numeric one keeps the stored data.
+            Dim sqlValues As String = "," & If(txtBaujahr.Text = String.Empty, "NULL", CStr(CLng(txtBaujahr.Text))) & ",'" & cmbAufbau.Text.Replace("'", "''") & "')"
             ' bestehende daten löschen
             m_datasource.ExcecuteNonQuery("delete from t_ekz_fensterzusatz where rkv_id in (@rkvids)".Replace("@rkvids", SqlInList))
             ' insert aller 
-            Dim sqlValues As String = "," & If(txtBaujahr.Text = String.Empty, "NULL", CStr(CLng(txtBaujahr.Text))) & ",'" & cmbAufbau.Text.Replace("'", "''") & "')"
 
             For Each wnd In ids
                 m_datasource.ExcecuteNonQuery("insert into t_ekz_fensterzusatz (rkv_id,baujahr,aufbau) values (" & wnd & sqlValues)
@@ -355,7 +357,7 @@ Public Class EKZMain
             PlugInManager.PublishInformation("Eigenschaftenfärbung", ProvidedName, Nothing, Nothing)
             CalcWindowStats()
         Catch ex As Exception
-
+            MsgBox("Fehler beim Zuweisen der Fensterdaten!" & vbCrLf & ex.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
         End Try
 
     End Sub
@@ -462,10 +464,10 @@ Public Class EKZMain
                             Dim wndGB As ISH.ISH2DEngine.ISHGraphObjects.ISHGPolyLine = wnd
                             ' schauen, das sollte poly sein. das heißt eine line minimum
                             Dim currPoints() As ISH.ISHGeometrics.ISHPoint = wndGB.Points
-                            ' Only the X of the first and last point is compared. If they differ,
-                            ' a copy with the first point appended closes the outline, so A,B,C
-                            ' becomes A,B,C,A and yields the segments AB, BC and CA.
-                            If wndGB.Points(0).X <> wndGB.Points(wndGB.Points.Length - 1).X Then
+                            ' If the first and last point differ, a copy with the first point
+                            ' appended closes the outline, so A,B,C becomes A,B,C,A and yields the
+                            ' segments AB, BC and CA.
+                            If wndGB.Points(0).X <> wndGB.Points(wndGB.Points.Length - 1).X OrElse wndGB.Points(0).Y <> wndGB.Points(wndGB.Points.Length - 1).Y Then
                                 ' umkopieren auf die haltung jeweils offen (oder bei Fenstern die bei gleichem index von beiden stimmen
                                 ReDim currPoints(wndGB.Points.Length) ' eins mehr
                                 Array.Copy(wndGB.Points, currPoints, wndGB.Points.Length)

@@ -141,7 +141,7 @@ Public Class EKZMain_old
     End Sub
 
     Private Sub ContainerFormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
-
+        RemoveHandler XMLProject.ActiveProjectChanged, AddressOf ActiveProjectChanged
     End Sub
 
     Private Sub ActiveProjectChanged(ByVal sender As Object, ByVal e As ISH.XMLStructure.ActiveProjectChangedEventArgs)
@@ -165,7 +165,7 @@ Public Class EKZMain_old
             Me.cbLiegenschaft.DataSource = dt
             cbLiegenschaft.SelectedValue = -1
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden der Liegenschaften!" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
         End Try
 
     End Sub
@@ -271,7 +271,7 @@ Public Class EKZMain_old
         idx = 0
         For Each r As Form In m_ReportWindows.Values
             r.WindowState = FormWindowState.Normal
-            r.Location = New Point(width * idx, 0)
+            r.Location = New Point(scr.WorkingArea.Left + width * idx, scr.WorkingArea.Top)
             r.Size = New Size(width, scr.WorkingArea.Height)
             idx += 1
         Next
@@ -404,10 +404,11 @@ Public Class EKZMain_old
             Call WriteFensterdaten(AllLines)
 
             Call Liegenschaftsinformation(sRKVIDs)
-
-            Call CloseExcelApp(m_ExcelApp)
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            ' Excel is released on every way out, also after a plan that failed to load or an error.
+            If Not (m_ExcelApp Is Nothing) Then Call CloseExcelApp(m_ExcelApp)
         End Try
     End Sub
 
@@ -542,14 +543,14 @@ Public Class EKZMain_old
                     ' One unreadable value stops the floor loop, and the facade rows below are not
                     ' written.
                     LogError("Ein Wert im Geschossblock wurde nicht ordnungsgemäß eingetragen." & vbCrLf & "RKV Id: " & r("rkv_id").ToString, "Gebauedegrenzen", Nothing)
-                    Return
+                    Exit Try
                 End If
             Next
 
             ' Facade segments follow all floor rows, written with width 0 and the height of their
             ' floor.
             For Each NEL As ISHEkLine In AllLines
-                ' Compared case-insensitively, unlike the window filter in WriteFensterdaten.
+                ' Compared case-insensitively, as is the window filter in WriteFensterdaten.
                 If NEL.Type.ToLower() = AussengrenzeLayerName.ToLower() Then
                     If dicGeschossHoehe.ContainsKey(NEL.GeschossIDShort) Then
                         WriteGGEntry(RowIdxExcel, WS, Math.Round(NEL.WndLength, 2), dicGeschossHoehe(NEL.GeschossIDShort), 0, NEL.AngText)
@@ -620,7 +621,7 @@ Public Class EKZMain_old
             ' One row per orientation and size. HoeheWeite joins HOEHE and WEITE, so HOEHE 150 and
             ' WEITE 120 give "150,120".
             Dim ListAsGrouping = From line In AllLines
-                                 Where line.Type = "FENSTERFLAECHE"
+                                 Where line.Type.ToLower() = "fensterflaeche"
                                  Group By Ausrichtung = line.AngText,
                                           Weite = line.SourceElement.AttachedObjects.ThemeFieldValColl("WEITE"),
                                           Hoehe = line.SourceElement.AttachedObjects.ThemeFieldValColl("HOEHE")

@@ -24,13 +24,14 @@ Public Class WindowDataTests
     End Sub
 
     <Fact>
-    Public Sub AssignStoresAnEmptyBaujahrAsNullAndNothingForText()
+    Public Sub AssignStoresAnEmptyBaujahrAsNullAndRefusesTextKeepingTheStoredData()
         Using s As New Session()
             s.Host.SelectElements(F001)
             Assign(s, "", "Einfachglas")
             Assert.Equal({F001 & "||Einfachglas"}, Session.Rows("select * from t_ekz_fensterzusatz where rkv_id = @p0", F001))
-            Assign(s, "19x5", "Einfachglas")
-            Assert.Empty(Session.Rows("select * from t_ekz_fensterzusatz where rkv_id = @p0", F001))
+            Assign(s, "19x5", "Doppelglas")
+            Assert.Equal({F001 & "||Einfachglas"}, Session.Rows("select * from t_ekz_fensterzusatz where rkv_id = @p0", F001))
+            Assert.Single(s.Dialogs, Function(d) d.StartsWith("Fehler beim Zuweisen der Fensterdaten!"))
         End Using
     End Sub
 
