@@ -56,7 +56,7 @@ Public Class ElementInfoProvider
             Dim newpublishedIDs As IEnumerable(Of ISH.ISH2DEngine.ISHGraphObjects.ISHGBase)
             Dim rkvids As String = ""
             newpublishedIDs = From base As ISH.ISH2DEngine.ISHGraphObjects.ISHGBase In Doc.GraphDoc.GraphObjects _
-                              Where base.GewerkID = 46
+                              Where base.GewerkID = EKZMain.FeGewerkId
             For Each item As ISH.ISH2DEngine.ISHGraphObjects.ISHGBase In newpublishedIDs
                 ' Quotes are doubled so each id stays one SQL string literal, e.g. a'b becomes
                 ' 'a''b'.
