@@ -490,7 +490,7 @@ Public Class EKZMain
                                 If line.WndLength > 0.3 Then
                                     ' The floor id is the last three of the first 14 characters.
                                     ' For the id "ABCDEFGHIJKLMNOP" that is "LMN".
-                                    line.GeschossIDShort = Strings.Right(CType(wndGB, ISH.ISH2DEngine.ISHGraphObjects.ISHGBase).RKVId.Substring(0, 14), 3)
+                                    line.GeschossIDShort = Strings.Right(wndGB.RKVId.Substring(0, 14), 3)
                                     line.BorderCategory = border
                                     ul.Add(line)
                                     ' gefunden -> nächstes Fenster
