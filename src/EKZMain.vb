@@ -586,11 +586,11 @@ Public Class EKZMain
             If ds.Windows IsNot Nothing AndAlso ds.Windows.Rows.Count > 0 Then
                 ' Only the property prefix of the first row is loaded. Rows from any other
                 ' property find no cache entries and keep their empty room and window fields.
-                Dim rkvid14 As String = Strings.Left(CType(ds.Windows.Rows(0).Item("RKVID"), String), 6)
+                Dim liegId As String = Strings.Left(CType(ds.Windows.Rows(0).Item("RKVID"), String), 6)
                 ' QRR
                 If m_QRRData Is Nothing Then
                     m_QRRData = New Dictionary(Of String, DataRow)
-                    For Each qrr As DataRow In m_datasource.RunQuery("SELECT * FROM QRR_RAUM WHERE Left(RKV_ID,6)='" & Replace(rkvid14, "'", "''") & "'").Rows
+                    For Each qrr As DataRow In m_datasource.RunQuery("SELECT * FROM QRR_RAUM WHERE Left(RKV_ID,6)='" & Replace(liegId, "'", "''") & "'").Rows
                         ' If the same RKV_ID appears twice, the first row is kept.
                         If Not m_QRRData.ContainsKey(qrr.Item("RKV_ID")) Then
                             m_QRRData.Add(qrr.Item("RKV_ID"), qrr)
@@ -600,7 +600,7 @@ Public Class EKZMain
                 ' Fenster
                 If m_EKZFenster Is Nothing Then
                     m_EKZFenster = New Dictionary(Of String, DataRow)
-                    For Each wnd As DataRow In m_datasource.RunQuery("SELECT * FROM T_EKZ_FENSTERZUSATZ WHERE Left(RKV_ID,6)='" & Replace(rkvid14, "'", "''") & "'").Rows
+                    For Each wnd As DataRow In m_datasource.RunQuery("SELECT * FROM T_EKZ_FENSTERZUSATZ WHERE Left(RKV_ID,6)='" & Replace(liegId, "'", "''") & "'").Rows
                         If Not m_EKZFenster.ContainsKey(wnd.Item("RKV_ID")) Then
                             m_EKZFenster.Add(wnd.Item("RKV_ID"), wnd)
                         End If
