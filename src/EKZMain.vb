@@ -28,8 +28,8 @@ Public Class EKZMain
     ' Die daten werden im Cache gehalten und bei möglicher wiederverwendung geliefert.
     Private m_QRRData As Dictionary(Of String, DataRow) ' Zuordnungstabelle für RKV_ID auf Numm / RaumBuch / Belegung
     Private m_EKZFenster As Dictionary(Of String, DataRow)  ' Zuordnungstabelle für RKV_ID auf Baujahr und Aufbau
-    Private m_docCatID As Integer = "1200"
-    Private m_DocWID As Integer = "1"
+    Private m_docCatID As Integer = 1200
+    Private m_DocWID As Integer = 1
     Private m_RKVID As String = ""
 
     Public Sub New()
@@ -514,7 +514,7 @@ Public Class EKZMain
                         If line.SourceElement IsNot Nothing AndAlso line.SourceElement.AttachedObjects IsNot Nothing AndAlso CType(line.SourceElement.AttachedObjects, ISHGraphNode).ThemeFieldValColl IsNot Nothing Then
                             ' The width starts as "0". Windows read WEITE and doors read BREITE,
                             ' so both land in the Length column.
-                            Dim WE As String = 0
+                            Dim WE As String = "0"
                             If line.SourceElement.GewerkID = Me.FeGewerkId Then
                                 WE = CType(line.SourceElement.AttachedObjects, ISHGraphNode).ThemeFieldValColl.Item("WEITE")
                             ElseIf line.SourceElement.GewerkID = Me.TuerGewerkId Then
