@@ -416,7 +416,7 @@ Public Class EKZMain_old
         Dim WB As Object = Nothing
         Dim WS As Object = Nothing
         Try
-            WB = GetWorkbook(WS_Gebaeudegrenzen)
+            WB = GetWorksheet(WS_Gebaeudegrenzen)
             ' Cell(r, c) on a range anchored at A1 addresses row r and column c of the sheet, so
             ' Cell(66, 1) is A66.
             WS = WB.Range("A1")
@@ -616,7 +616,7 @@ Public Class EKZMain_old
 
     Private Sub WriteFensterdaten(AllLines As List(Of ISHEkLine))
         Try
-            Dim Cell = GetWorkbook(WS_Fensterdaten).Range("A1")
+            Dim Cell = GetWorksheet(WS_Fensterdaten).Range("A1")
             Dim RowIdxExcel As Integer = 5
             ' One row per orientation and size. HoeheWeite joins HOEHE and WEITE, so HOEHE 150 and
             ' WEITE 120 give "150,120".
@@ -698,7 +698,7 @@ Public Class EKZMain_old
     Private Sub Liegenschaftsinformation(RKVIds As String)
 
         Try
-            Dim Cell = GetWorkbook(WS_Endblatt).Range("A1")
+            Dim Cell = GetWorksheet(WS_Endblatt).Range("A1")
             'RKVIds aus dem SQLIn Statement extrahieren und ersten Eintrag für die Straßen und andere Informationsabfrage verwenden
             Dim FirstRKVId As String = RKVIds.Split(","c)(0).Replace("'", "")
 
@@ -756,7 +756,7 @@ Public Class EKZMain_old
     ''' Returns Nothing after logging a failure. Callers then fail on .Range and log in their own
     ''' Catch.
     ''' </summary>
-    Private Function GetWorkbook(Name As String) As Object
+    Private Function GetWorksheet(Name As String) As Object
         Try
             If Not (m_ExcelApp Is Nothing) Then
                 Return m_ExcelApp.Worksheets(Name)
@@ -805,7 +805,7 @@ Public Class EKZMain_old
 
     ''' <summary>
     ''' Releases only this process's reference, and Excel itself keeps running and visible. Callers
-    ''' pass m_ExcelApp as App, so afterwards it is Nothing and later GetWorkbook calls log an
+    ''' pass m_ExcelApp as App, so afterwards it is Nothing and later GetWorksheet calls log an
     ''' error.
     ''' </summary>
     Private Sub CloseExcelApp(ByRef App As Object)
