@@ -413,17 +413,17 @@ Public Class EKZMain_old
     End Sub
 
     Private Sub WriteGebaeudeGrenzen(AllLines As List(Of ISHEkLine), RKVIds As String)
-        Dim WB As Object = Nothing
-        Dim WS As Object = Nothing
+        Dim Sheet As Object = Nothing
+        Dim Cell As Object = Nothing
         Try
-            WB = GetWorksheet(WS_Gebaeudegrenzen)
+            Sheet = GetWorksheet(WS_Gebaeudegrenzen)
             ' Cell(r, c) on a range anchored at A1 addresses row r and column c of the sheet, so
             ' Cell(66, 1) is A66.
-            WS = WB.Range("A1")
+            Cell = Sheet.Range("A1")
 
-            ' ReleaseComObject sets WB to Nothing through ByRef, so the release after the Try runs
-            ' only when an exception came before this line. The range in WS stays in use.
-            ReleaseComObject(WB)
+            ' ReleaseComObject sets Sheet to Nothing through ByRef, so the release after the Try
+            ' runs only when an exception came before this line. The range in Cell stays in use.
+            ReleaseComObject(Sheet)
             Dim RowIdxExcel As Integer = 8
 
             Dim sql As String
@@ -518,15 +518,15 @@ Public Class EKZMain_old
                     GeschossflaecheDLast = GeschossflaecheD
 
                     ' Geschossfläche Rechteck
-                    Call WriteGGEntry(RowIdxExcel, WS, GeschossflaecheD, GeschosshoeheD, r("Name").ToString())
+                    Call WriteGGEntry(RowIdxExcel, Cell, GeschossflaecheD, GeschosshoeheD, r("Name").ToString())
 
                     ' Floor 100 gets two extra rows. KD uses SumLast as accumulated so far, i.e.
                     ' the differences of all earlier rows with ID up to 100 plus floor 100 itself.
                     If IDGeschoss = "100" Then
                         ' Geschossfläche EG
-                        Call WriteGGEntry(RowIdxExcel, WS, GeschossflaecheD, GeschosshoeheD, "GF")
+                        Call WriteGGEntry(RowIdxExcel, Cell, GeschossflaecheD, GeschosshoeheD, "GF")
                         ' Kellerdecke
-                        Call WriteGGEntry(RowIdxExcel, WS, GeschossflaecheDSumLast, GeschosshoeheD, "KD")
+                        Call WriteGGEntry(RowIdxExcel, Cell, GeschossflaecheDSumLast, GeschosshoeheD, "KD")
 
                     End If
 
@@ -534,9 +534,9 @@ Public Class EKZMain_old
                     ' over floors above 100.
                     If RowDt = dtGeschossBlock.Rows.Count - 1 Then
                         ' Oberste Geschossdecke
-                        Call WriteGGEntry(RowIdxExcel, WS, GeschossflaecheD, GeschosshoeheD, "OD")
+                        Call WriteGGEntry(RowIdxExcel, Cell, GeschossflaecheD, GeschosshoeheD, "OD")
                         ' Dachfläche
-                        Call WriteGGEntry(RowIdxExcel, WS, GeschossflaecheDSum, GeschosshoeheD, "AD")
+                        Call WriteGGEntry(RowIdxExcel, Cell, GeschossflaecheDSum, GeschosshoeheD, "AD")
                     End If
 
                 Else
@@ -553,7 +553,7 @@ Public Class EKZMain_old
                 ' Compared case-insensitively, as is the window filter in WriteFensterdaten.
                 If NEL.Type.ToLower() = AussengrenzeLayerName.ToLower() Then
                     If dicGeschossHoehe.ContainsKey(NEL.GeschossIDShort) Then
-                        WriteGGEntry(RowIdxExcel, WS, Math.Round(NEL.WndLength, 2), dicGeschossHoehe(NEL.GeschossIDShort), 0, NEL.AngText)
+                        WriteGGEntry(RowIdxExcel, Cell, Math.Round(NEL.WndLength, 2), dicGeschossHoehe(NEL.GeschossIDShort), 0, NEL.AngText)
                     Else
                         ' The segment is logged and skipped, and the loop continues with the next
                         ' one.
@@ -566,12 +566,12 @@ Public Class EKZMain_old
             LogError(ex.Message, "WriteGebaeudeDaten", ex)
         End Try
 
-        If (Not WB Is Nothing) Then
-            ReleaseComObject(WB)
+        If (Not Sheet Is Nothing) Then
+            ReleaseComObject(Sheet)
         End If
 
-        If Not WS Is Nothing Then
-            ReleaseComObject(WS)
+        If Not Cell Is Nothing Then
+            ReleaseComObject(Cell)
         End If
 
     End Sub
@@ -791,10 +791,10 @@ Public Class EKZMain_old
     ''' ByRef clears the caller's variable. Collect and WaitForPendingFinalizers let the released
     ''' runtime wrappers be finalized right away.
     ''' </summary>
-    Private Sub ReleaseComObject(ByRef WB As Object)
+    Private Sub ReleaseComObject(ByRef ComObject As Object)
         Try
-            Runtime.InteropServices.Marshal.ReleaseComObject(WB)
-            WB = Nothing
+            Runtime.InteropServices.Marshal.ReleaseComObject(ComObject)
+            ComObject = Nothing
             GC.Collect()
             GC.WaitForPendingFinalizers()
         Catch ex As Exception
